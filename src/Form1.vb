@@ -48,8 +48,8 @@ Public Class Form1
         Me.cmbPortName.Items.Clear()
         ' 使用可能なポートがあればコンボボックスに追加
         For Each s As String In ports
-            ' Keeps only the first four characters, e.g. "COM3".
-            Me.cmbPortName.Items.Add(Microsoft.VisualBasic.Left(s, 4))
+            ' The whole name, e.g. "COM10" or "/dev/ttyUSB0".
+            Me.cmbPortName.Items.Add(s)
         Next
 
         ' デフォルト値設定
