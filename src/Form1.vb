@@ -215,10 +215,11 @@ Public Class Form1
         Label3.Text = Dat
 
         ' For example, 35.5 gives "+35*30:00", the form sent after ":Sd ".
+        ' A negative declination is formatted from its size; Ch below gives its sign.
         dDd = Double.Parse(Me.DataGridView1.CurrentRow().Cells(2).Value())
-        iHour = Int(dDd)
-        iMin = Int(60 * (dDd - iHour))
-        iSec = 3600 * (dDd - iHour - iMin / 60)
+        iHour = Int(Math.Abs(dDd))
+        iMin = Int(60 * (Math.Abs(dDd) - iHour))
+        iSec = 3600 * (Math.Abs(dDd) - iHour - iMin / 60)
         If (iSec = 60) Then
             iSec = 0
             iMin += 1
@@ -300,9 +301,9 @@ Public Class Form1
                     iSec.ToString("D1")
 
                 dDd = Double.Parse(Me.DataGridView1.Rows(nextRow).Cells(2).Value())
-                iHour = Int(dDd)
+                iHour = Int(Math.Abs(dDd))
                 ' Rounded to whole arcminutes: 35.51 gives 30.6 + 0.5, shown as "+35*31".
-                iMin = Int(60 * (dDd - iHour) + 0.5)
+                iMin = Int(60 * (Math.Abs(dDd) - iHour) + 0.5)
                 If (iMin = 60) Then
                     iMin = 0
                     iHour += 1
