@@ -328,7 +328,8 @@ Public Class Form1
 
                 If setCom = True Then
                     If Me.CheckBox1.Checked = False Then
-                        Call Track()
+                        ' The rates of the row whose time came, drawn in Label19 and Label20 above.
+                        Call Track2(Me.Label19.Text, Me.Label20.Text)
                     Else
                         Call GOTOmode()
                     End If
