@@ -875,8 +875,11 @@ Public Class Form1
             Call Track2(dSec_T, dSec_C)
 
             nextRow += 1
+            ' Passing the last row ends the automatic steps, as its time coming does in Timer1.
             If (nextRow > nLine - 1) Then
                 nextRow -= 1
+                Me.Timer2.Enabled = False
+                Me.Label13.Text = "TRACKING"
             End If
 
             Me.DataGridView1.Item(0, nextRow).Style.BackColor = Color.LightGray

@@ -104,6 +104,11 @@ Public Class Form1Tests
         Assert.True(Highlighted(2))
         Assert.False(Highlighted(1))
         Assert.Equal({"TRACKING"}, StatusSeen())
+        ' Started again once the last row has passed, each row left is passed over once, then it ends.
+        DoubleClickRow(1)
+        Click("START_Button")
+        Pump(3000)
+        Assert.Equal({"@CR-15#", "@CD-7#", "@CE1#", "@CR35#", "@CD-14#", "@CE1#"}, MountGot())
     End Sub
 
     <Fact>
