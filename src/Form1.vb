@@ -742,17 +742,17 @@ Public Class Form1
                 End Try
             End If
 
-            ' Assigning the Single to an Integer rounds to nearest, ties to even, after the added
-            ' 0.5. For example, 10 s/h gives 28.202, sent as "@CR28#".
-            iTmp = CSng(2.7702 * Single.Parse(Label7.Text) + 0.5)
+            ' Int of the value plus 0.5 rounds to nearest. For example, 10 s/h gives 27.702, sent
+            ' as "@CR28#".
+            iTmp = Int(2.7702 * Single.Parse(Label7.Text) + 0.5)
             str = "@CR" & iTmp.ToString & "#"
             ' 2ms pos/change for RA   pos/h = 2e-3 s/h * (3600./360.) * pos/deg = 2.7702 pos/h
             Call Serialwrite(str)
             Threading.Thread.Sleep(50)
             str = Serialread()
 
-            ' For example, 100 "/h gives 100 / 5.4148 + 0.5 = 18.97, sent as "@CD19#".
-            iTmp = CSng(Single.Parse(Label9.Text) / 5.4148 + 0.5)
+            ' For example, 100 "/h gives 100 / 5.4148 = 18.47, sent as "@CD18#".
+            iTmp = Int(Single.Parse(Label9.Text) / 5.4148 + 0.5)
             str = "@CD" & iTmp.ToString & "#"
             '  5.4148 paluse/"
             Call Serialwrite(str)
@@ -803,15 +803,15 @@ Public Class Form1
                 End Try
             End If
 
-            ' Track2(0, 0) sends "@CR0#" and "@CD0#", since 0.5 rounds to the even 0.
-            iTmp = CSng(2.7702 * dRA + 0.5)
+            ' Track2(0, 0) sends "@CR0#" and "@CD0#", since Int(0.5) is 0.
+            iTmp = Int(2.7702 * dRA + 0.5)
             str = "@CR" & iTmp.ToString & "#"
             ' 2ms pos/change for RA   pos/h = 2e-3 s/h * (3600./360.) * pos/deg = 2.7702 pos/h
             Call Serialwrite(str)
             Threading.Thread.Sleep(50)
             str = Serialread()
 
-            iTmp = CSng(dDEC / 5.4148 + 0.5)
+            iTmp = Int(dDEC / 5.4148 + 0.5)
             str = "@CD" & iTmp.ToString & "#"
             '  5.4148 paluse/"
             Call Serialwrite(str)

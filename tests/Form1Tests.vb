@@ -63,7 +63,7 @@ Public Class Form1Tests
         Assert.Empty(MountGot())
         PickPort(MountPort)
         Click("TRACK_Button")
-        Assert.Equal({"@CR28#", "@CD19#", "@CE1#"}, MountGot())
+        Assert.Equal({"@CR28#", "@CD18#", "@CE1#"}, MountGot())
     End Sub
 
     <Fact>
@@ -97,10 +97,10 @@ Public Class Form1Tests
         Click("START_Button")
         Pump(1500)
         ' The row passed earlier today is passed over with its rates sent; the next one waits.
-        Assert.Equal({"@CR28#", "@CD19#", "@CE1#"}, MountGot())
+        Assert.Equal({"@CR28#", "@CD18#", "@CE1#"}, MountGot())
         Assert.True(Highlighted(1))
         Pump(8000)
-        Assert.Equal({"@CR-15#", "@CD-7#", "@CE1#", "@CR35#", "@CD-14#", "@CE1#"}, MountGot())
+        Assert.Equal({"@CR-15#", "@CD-7#", "@CE1#", "@CR34#", "@CD-15#", "@CE1#"}, MountGot())
         Assert.True(Highlighted(2))
         Assert.False(Highlighted(1))
         Assert.Equal({"TRACKING"}, StatusSeen())
@@ -108,7 +108,7 @@ Public Class Form1Tests
         DoubleClickRow(1)
         Click("START_Button")
         Pump(3000)
-        Assert.Equal({"@CR-15#", "@CD-7#", "@CE1#", "@CR35#", "@CD-14#", "@CE1#"}, MountGot())
+        Assert.Equal({"@CR-15#", "@CD-7#", "@CE1#", "@CR34#", "@CD-15#", "@CE1#"}, MountGot())
     End Sub
 
     <Fact>
