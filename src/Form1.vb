@@ -138,12 +138,13 @@ Public Class Form1
                 nLine += 1
             Loop
 
-            ' On any exception, the message is shown and Nothing is returned.
+            ' On any exception, the message is shown and the rows read before it are returned.
             Return strCsv
 
         Catch ex As Exception
 
             MsgBox(ex.Message)
+            Return strCsv
 
         Finally
 
