@@ -363,7 +363,7 @@ Public Class Form1
 
     End Sub
 
-    Private Sub Button3_Click(sender As Object, e As EventArgs) Handles START_Button.Click
+    Private Sub START_Button_Click(sender As Object, e As EventArgs) Handles START_Button.Click
 
         ' Timer2 only blinks the status. Timer1 runs the schedule while Timer2 is enabled.
         Timer2.Interval = 750
@@ -390,7 +390,7 @@ Public Class Form1
             End If
         End If
     End Sub
-    Private Sub Button4_Click(sender As Object, e As EventArgs) Handles STOP_Button.Click
+    Private Sub STOP_Button_Click(sender As Object, e As EventArgs) Handles STOP_Button.Click
 
         If setCom = True Then
             Call Track2(0, 0)
@@ -411,12 +411,12 @@ Public Class Form1
 
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles TRACK_Button.Click
+    Private Sub TRACK_Button_Click(sender As Object, e As EventArgs) Handles TRACK_Button.Click
 
         Call Track()
 
     End Sub
-    Private Sub Button5_Click(sender As Object, e As EventArgs) Handles SYNC_Button.Click
+    Private Sub SYNC_Button_Click(sender As Object, e As EventArgs) Handles SYNC_Button.Click
 
         Call Sync()
 
